@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="PatientAuditLog.aspx.vb" Inherits="OP_PatientAuditLog" EnableEventValidation="false" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="PatientAuditLog.aspx.vb" Inherits="OP_PatientAuditLog" EnableEventValidation="false" %>
 
 <!DOCTYPE html>
 
@@ -7,7 +7,9 @@
     <title>Patient Audit Log</title>
     <link href="../css/EMRStyle.css" rel="stylesheet" type="text/css" />
     <link href="../css/EMRPatientRecord.css" rel="stylesheet" type="text/css" />
-    <link href="../jqueryui/css/cupertino/jquery-ui-1.10.0.custom.css" rel="stylesheet" type="text/css" />
+    <link href="../node_modules/jquery-ui-themes/themes/cupertino/jquery-ui.min.css" rel="stylesheet" type="text/css" />
+    <script src="../node_modules/jquery/dist/jquery.min.js" type="text/javascript"></script>
+    <script src="../node_modules/jquery-ui-dist/jquery-ui.min.js" type="text/javascript"></script>
    
     <style>
         .divrptAuditLog {
@@ -37,6 +39,37 @@
             padding:5px;
         }
     </style>
+    <script type="text/javascript">
+        function DateFunction() {
+            $('#txtFrom, #txtTo').attr('readonly', 'readonly').datepicker({ dateFormat: 'dd/mm/yy' });
+        }
+        function SetDatatable() {
+            $('#divrptAuditLog').css({ 'overflow-y': 'scroll', 'height': '450px' });
+        }
+        function ShowError(title, message) {
+            alert(title + ': ' + message);
+        }
+        function PrintLabOutput(from, to, module, activity, patientId, ipNo) {
+            var table = $('#tbldayEndSettle').clone();
+            table.find('tr:last').show();
+            var filters = $('<p>').text('From: ' + from + '  To: ' + to + '  Module: ' + (module || 'All') + '  Activity: ' + (activity || 'All') +
+                '  Patient ID: ' + patientId + '  IP #: ' + ipNo);
+            var win = window.open('', '_blank');
+            win.document.write('<html><head><title>Patient Audit Log</title></head><body><h3>Patient Audit Log</h3>' +
+                filters[0].outerHTML + (table.length ? table[0].outerHTML : '') + '</body></html>');
+            win.document.close();
+            win.print();
+        }
+        function ConvertNumber(field, method, name) {
+            if (field.value.length == 0) return;
+            var data = {};
+            data[name] = field.value;
+            $.ajax({ type: 'POST', url: 'PatientAuditLog.aspx/' + method, contentType: 'application/json; charset=utf-8',
+                data: JSON.stringify(data), dataType: 'json', success: function (r) { field.value = r.d; } });
+        }
+        function GetPatientNumber(field) { ConvertNumber(field, 'PatientNoConvert', 'Ptno'); }
+        function GetIpNumber(field) { ConvertNumber(field, 'GetIpNumber', 'Ipno'); }
+    </script>
 </head>
 <body style="margin: 0 auto;">
     <form id="form1" runat="server">
@@ -189,6 +222,7 @@
                             </FooterTemplate>
                         </asp:Repeater>
                     </div>
+                    <div id="divNoData" style="display:none;">No records found.</div>
                     </ContentTemplate>
                     <Triggers>
                                 <asp:PostBackTrigger ControlID="btnExportExcel" />
@@ -203,7 +237,7 @@
                               <button id="btnPrint" class="NewButton" accesskey="P" style="width: 100px; height: 30px;" runat="server">
                     <u>P</u>rint [Alt+P]</button>
                               <asp:Button ID="btClose" runat="server" class="NewButton"
-                        AccessKey="O" Text="Close [Alt+O]" Style="height:30px;" UseSubmitBehavior="false" />
+                        AccessKey="O" Text="Close [Alt+O]" Style="height:30px;" UseSubmitBehavior="false" OnClientClick="window.close(); return false;" />
                   </div>
         </div>
     </form>
