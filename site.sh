@@ -15,7 +15,7 @@ dotnet build src/App.vbproj
 # The servers go first, so that the database can be made again.
 [ -f /tmp/auditlog-nginx.pid ] && kill "$(cat /tmp/auditlog-nginx.pid)" 2> /dev/null || true
 pkill -f fastcgi-mono-server4 || true
-pg_ctlcluster 15 main start 2> /dev/null || true
+pg_ctlcluster 15 main start > /dev/null 2>&1 || true
 su postgres -c "psql -q -c 'DROP DATABASE IF EXISTS auditlog WITH (FORCE)' -c 'DROP ROLE IF EXISTS auditlog' \
     -c \"CREATE ROLE auditlog LOGIN PASSWORD 'auditlog'\" -c 'CREATE DATABASE auditlog OWNER auditlog'"
 export PGPASSWORD=auditlog

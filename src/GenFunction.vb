@@ -14,8 +14,9 @@ Namespace Cylaza.Mediware.CAS.Domain
             End If
         End Sub
 
-        ''' <summary>Runs the script in the browser after a full load or a partial postback; the script is its own key.</summary>
-        Public Sub RunScript(ByVal page As Page, ByVal script As String, ByVal addScriptTags As Boolean)
+        ''' <summary>Runs the script in the browser after a full load or a partial postback; the script is its own key.
+        ''' Callers pass False for the ShowError warnings, which must run all the same.</summary>
+        Public Sub RunScript(ByVal page As Page, ByVal script As String, ByVal flag As Boolean)
             ScriptManager.RegisterStartupScript(page, page.GetType(), script, script, True)
         End Sub
 
@@ -23,7 +24,7 @@ Namespace Cylaza.Mediware.CAS.Domain
             Return Date.TryParseExact(text, format, CultureInfo.InvariantCulture, DateTimeStyles.None, result)
         End Function
 
-        ''' <summary>Appends a line to App_Data/PatientAuditLog.log of the site.</summary>
+        ''' <summary>Appends a line to App_Data/PatientAuditLog.log of the site; every caller passes "" for s1 and s2.</summary>
         Public Sub AddToLogFile(ByVal message As String, ByVal ex As Exception, ByVal s1 As String, ByVal s2 As String)
             Dim folder As String = Path.Combine(HttpRuntime.AppDomainAppPath, "App_Data")
             Directory.CreateDirectory(folder)

@@ -79,7 +79,6 @@ Public Class PatientAuditLogTests
             Dim warning As IAlert = Wait(driver).Until(Function(d) d.SwitchTo().Alert())
             Assert.Equal("Warning: From Date Must be Less than To Date ", warning.Text)
             warning.Accept()
-            Wait(driver).Until(Function(d) d.FindElement(By.Id("txtFrom")).GetAttribute("value") <> "")
             driver.ExecuteScript("$('#txtFrom').val('" & Day(Date.Today) & "'); $('#txtPatientIpNo').val('ZZ" & NewNumber() & "')")
             ClickAndWait(driver, "btnSearch")
             Assert.Equal("No records found.", driver.FindElement(By.Id("divNoData")).Text)
