@@ -86,7 +86,8 @@ Public Module Site
 
     Private Function IsStale(element As IWebElement) As Boolean
         Try
-            Return element.Enabled AndAlso False
+            element.GetAttribute("id")
+            Return False
         Catch ex As StaleElementReferenceException
             Return True
         End Try
