@@ -15,9 +15,10 @@ Namespace Cylaza.Mediware.CAS.Domain
         End Sub
 
         ''' <summary>Runs the script in the browser after a full load or a partial postback; the script is its own key.
-        ''' Callers pass False for the ShowError warnings, which must run all the same.</summary>
+        ''' Callers pass False for the ShowError warnings, which must run all the same.
+        ''' Each script ends with ";": Mono joins a full postback's startup scripts into one block.</summary>
         Public Sub RunScript(ByVal page As Page, ByVal script As String, ByVal flag As Boolean)
-            ScriptManager.RegisterStartupScript(page, page.GetType(), script, script, True)
+            ScriptManager.RegisterStartupScript(page, page.GetType(), script, script & ";", True)
         End Sub
 
         Public Function ConvertToDate(ByVal text As String, ByRef result As Date, ByVal format As String) As Boolean

@@ -64,12 +64,14 @@ Partial Public Class OP_PatientAuditLog
             Else
                 _genFun.RunScript(Me, "ShowError('Warning','Must Enter From Date ')", False)
                 txtFrom.Focus()
+                Exit Sub
             End If
             If txtTo.Value.Trim.Length > 0 Then
                 If _genFun.ConvertToDate(txtTo.Value.Trim, _TDate, "dd/MM/yyyy") = False Then Throw New Exception("Error in To Date Format !")
             Else
                 _genFun.RunScript(Me, "ShowError('Warning','Must Enter To Date ')", False)
                 txtTo.Focus()
+                Exit Sub
             End If
 
             If _FDate > _TDate Then
@@ -102,6 +104,7 @@ Partial Public Class OP_PatientAuditLog
             _genFun.RunScript(Me, "DateFunction();", True)
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
+            _genFun.RunScript(Me, "ShowError('Error','" & HttpUtility.JavaScriptStringEncode(ex.Message) & "')", False)
         End Try
     End Sub
     Protected Sub btnSearch_ServerClick(sender As Object, e As System.EventArgs) Handles btnSearch.ServerClick
@@ -139,12 +142,14 @@ Partial Public Class OP_PatientAuditLog
             Else
                 _genFun.RunScript(Me, "ShowError('Warning','Must Enter From Date ')", False)
                 txtFrom.Focus()
+                Exit Sub
             End If
             If txtTo.Value.Trim.Length > 0 Then
                 If _genFun.ConvertToDate(txtTo.Value.Trim, _TDate, "dd/MM/yyyy") = False Then Throw New Exception("Error in To Date Format !")
             Else
                 _genFun.RunScript(Me, "ShowError('Warning','Must Enter To Date ')", False)
                 txtTo.Focus()
+                Exit Sub
             End If
             If ddlModule.SelectedValue <> "ALL" Then _FModules = ddlModule.SelectedItem.Value.Trim
             If ddlActivity.SelectedIndex > 0 Then _Filter &= " AND APC_ACTION ='" & ddlActivity.Value.Trim & "'"
@@ -154,6 +159,7 @@ Partial Public Class OP_PatientAuditLog
             _genFun.RunScript(Me, "SetDatatable();", True)
         Catch ex As Exception
             _genFun.AddToLogFile("Failed to Print_ServerClick :" & "PrintLabOutput(" & txtFrom.Value & "," & txtTo.Value & ",'" & _Filter & "','" & _FModules & "');", Nothing, "", "")
+            _genFun.RunScript(Me, "ShowError('Error','" & HttpUtility.JavaScriptStringEncode(ex.Message) & "')", False)
         End Try
 
     End Sub
