@@ -78,7 +78,7 @@
             <div>
                 <div class="divRowContainer">
              
-                <asp:UpdatePanel ID="UpdPanelSyvebex" runat="server" >
+                <asp:UpdatePanel ID="UpdPanelAnto" runat="server" >
                     <ContentTemplate>
                         <table width="100%">
                             <tr>
