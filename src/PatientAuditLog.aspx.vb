@@ -130,7 +130,6 @@ Partial Public Class OP_PatientAuditLog
             Response.End()
         Catch ex As Exception
             _genFun.AddToLogFile("Method : " & System.Reflection.MethodBase.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " & HttpContext.Current.Request.RawUrl, ex, "", "")
-            Dim _strError As String = ex.ToString()
         End Try
     End Sub
     Public Overrides Sub VerifyRenderingInServerForm(ByVal control As Control)
@@ -166,21 +165,16 @@ Partial Public Class OP_PatientAuditLog
     <WebMethod>
     Public Shared Function PatientNoConvert(Ptno As String) As String
         Dim _PatientBLL As New PatientBLL
-        Dim _Patient As String
-        _Patient = _PatientBLL.PatientNumberConvert(Ptno.Trim())
-        Return _Patient
+        Return _PatientBLL.PatientNumberConvert(Ptno.Trim())
     End Function
     <WebMethod>
     Public Shared Function GetIpNumber(Ipno As String) As String
         Dim _ipno As String = ""
         If Ipno.Trim.Length > 0 Then
             If IsNumeric(Ipno) Then
-                _ipno = HttpContext.Current.Session("HoCode") & Ipno.ToString().Trim().PadLeft(8, "0"c)
+                _ipno = HttpContext.Current.Session("HoCode") & Ipno.Trim().PadLeft(8, "0"c)
             Else
-                Dim first2 As String
-                first2 = Left(Ipno, 2)
-                Ipno = first2 + Format(CLng(Mid(Ipno, 3, Len(Ipno))), "00000000")
-                _ipno = Ipno
+                _ipno = Left(Ipno, 2) + Format(CLng(Mid(Ipno, 3, Len(Ipno))), "00000000")
             End If
         End If
         Return _ipno
