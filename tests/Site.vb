@@ -58,7 +58,7 @@ Public Module Site
         Return client.PostAsync(PageUrl, New FormUrlEncodedContent(form)).Result
     End Function
 
-    ''' <summary>Headless Chromium, signed in as "tester" of hospital HO at the page (with the query given).</summary>
+    ''' <summary>Headless Chromium, signed in as "tester" of hospital HO at the page (with the query given), once the page has loaded.</summary>
     Public Function Browser(Optional query As String = "") As ChromeDriver
         Dim options As New ChromeOptions With {.BinaryLocation = "/usr/bin/chromium"}
         options.AddArguments("--headless", "--no-sandbox", "--disable-gpu", "--disable-background-networking",
@@ -68,6 +68,7 @@ Public Module Site
         driver.FindElement(By.Name("UserName")).SendKeys("tester")
         driver.FindElement(By.Name("HoCode")).SendKeys("HO")
         driver.FindElement(By.Id("btnSignIn")).Click()
+        Wait(driver).Until(Function(d) d.FindElement(By.Id("txtFrom")))
         Return driver
     End Function
 
